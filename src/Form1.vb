@@ -511,28 +511,30 @@ myErrorHandler:
     End Sub
 
     ''' <summary>
-    ''' Restores the saved InDesign preferences and returns the form to its starting state. This
-    ''' needs myInDesign, as set by a layout button. The file must be chosen again before another
-    ''' run.
+    ''' Restores the saved InDesign preferences, once a layout button has set myInDesign, and
+    ''' returns the form to its starting state. The file must be chosen again before another run.
     ''' </summary>
     Private Sub majfintache()
         'remise en état initiale avant l'appui sur le bouton de transformation
 
         'restauration des préférences d'évaluation des mesures enregistrées
-        myInDesign.ViewPreferences.HorizontalMeasurementUnits = prefInDesignHori
-        myInDesign.ViewPreferences.VerticalMeasurementUnits = prefInDesignVerti
-        myInDesign.ViewPreferences.RulerOrigin = prefInDesignOri
-        myInDesign.MarginPreferences.Top = prefInDesignMargTop
-        myInDesign.MarginPreferences.Bottom = prefInDesignMargBot
-        myInDesign.MarginPreferences.Left = prefInDesignMargLef
-        myInDesign.MarginPreferences.Right = prefInDesignMargRig
+        If Not myInDesign Is Nothing Then
+            myInDesign.ViewPreferences.HorizontalMeasurementUnits = prefInDesignHori
+            myInDesign.ViewPreferences.VerticalMeasurementUnits = prefInDesignVerti
+            myInDesign.ViewPreferences.RulerOrigin = prefInDesignOri
+            myInDesign.MarginPreferences.Top = prefInDesignMargTop
+            myInDesign.MarginPreferences.Bottom = prefInDesignMargBot
+            myInDesign.MarginPreferences.Left = prefInDesignMargLef
+            myInDesign.MarginPreferences.Right = prefInDesignMargRig
+        End If
 
 
-        TextBox1.Text = "Importation terminée...Importation is finished"
         NumericUpDown1.Text = 1
         NumericUpDown2.Text = 2
         ComboBox1.SelectedIndex = 0 ' le format pdf à placer est "choisir..."
         ComboBox2.SelectedIndex = 0 ' le format final est "choisir..."
+        ' Set after the lists are reset, since their change events empty TextBox1.
+        TextBox1.Text = "Importation terminée...Importation is finished"
         ComboBox1.Enabled = False 'le choix du format pdf est désactivé
         ComboBox2.Enabled = False 'le choix du format final est désactivé
         NumericUpDown1.Enabled = False ' la page de départ ne peut pas être sélectionnée
