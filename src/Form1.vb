@@ -72,11 +72,13 @@ myErrorHandler:
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
+        On Error GoTo myErrorHandler ' en cas d'erreur
+
         If OpenFileDialog1.ShowDialog = DialogResult.OK Then ' click sur le bouton de sélection de fichier
             'lecture du fichier pdf
             Dim reader As StreamReader = New StreamReader(OpenFileDialog1.FileName)
-            ' Opening the reader raises an exception if the chosen file cannot be read. It is
-            ' closed at once.
+            ' Opening the reader raises an exception if the chosen file cannot be read, and the
+            ' handler below shows it. It is closed at once.
             reader.Close()
         End If
 
@@ -90,8 +92,6 @@ myErrorHandler:
             NumericUpDown2.Enabled = True ' la page de fin peut être sélectionnée
             TextBox4.Text = OpenFileDialog1.FileName ' affichage du chemin du fichier pdf
         End If
-
-        On Error GoTo myErrorHandler ' en cas d'erreur
 
         Err.Description = "Désolé, échec de l'importation...sorry importation failed"
 
