@@ -132,6 +132,8 @@ Public Class Form1Tests
         Assert.Empty(Impose(A4Portrait, 4, 4, A3, form.Button9))
         AssertStartingState()
         Assert.Equal("Importation terminée...Importation is finished", form.TextBox1.Text)
+        Assert.Empty(Impose(A4Portrait, 7, 7, A3, form.Button6))
+        AssertStartingState()
     End Sub
 
     ''' <summary>The target goes through A3 first, so that "choisir" is a change too.</summary>
