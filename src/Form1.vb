@@ -272,18 +272,17 @@ myErrorHandler:
                         'changement de la page à placer
                         myPDFPlacePreferences.PageNumber = nPage
                         'récupération de la partie j,i de page pour placement
-                        Dim row As Integer = (FindW / (k + 1)) * m
-                        ' row is the horizontal offset worked out from the width, and collone the
-                        ' vertical one from the height. Both are stored as whole mm, e.g. 297 / 2
-                        ' = 148.5 is stored as 148.
-                        Dim collone As Integer = (FindH / (j + 1)) * l
+                        Dim hDestination As Integer = (FindW / (k + 1)) * m
+                        ' Both offsets are stored as whole mm, e.g. 297 / 2 = 148.5 is stored as
+                        ' 148.
+                        Dim vDestination As Integer = (FindH / (j + 1)) * l
                         ' tableau contenant la valeur du positionnement
                         Dim ptDestination As Array = Array.CreateInstance(GetType(Integer), 2)
                         ' le tableau contient la position haut/bas et droite/gauche
-                        ptDestination.SetValue(row, 0) ' x (haut-bas)
+                        ptDestination.SetValue(hDestination, 0) ' x (haut-bas)
                         ' Index 0 takes the width-based offset and index 1 the height-based
                         ' offset.
-                        ptDestination.SetValue(collone, 1) ' y (droite-gauche)
+                        ptDestination.SetValue(vDestination, 1) ' y (droite-gauche)
 
                         'placement du pdf dans une page du nouveau document
                         myDocument.Pages.item(i + 1).Place(OpenFileDialog1.FileName, ptDestination)
@@ -457,13 +456,13 @@ myErrorHandler:
                         'changement de la page à placer
                         myPDFPlacePreferences.PageNumber = nPage
                         'récupération de la partie j,i de page pour placement
-                        Dim row As Integer = (FindW / (k + 1)) * m
-                        Dim collone As Integer = (FindH / (j + 1)) * l
+                        Dim hDestination As Integer = (FindW / (k + 1)) * m
+                        Dim vDestination As Integer = (FindH / (j + 1)) * l
                         ' tableau contenant la valeur du positionnement
                         Dim ptDestination As Array = Array.CreateInstance(GetType(Integer), 2)
                         ' le tableau contient la position haut/bas et droite/gauche
-                        ptDestination.SetValue(row, 0) ' x (haut-bas)
-                        ptDestination.SetValue(collone, 1) ' y (droite-gauche)
+                        ptDestination.SetValue(hDestination, 0) ' x (haut-bas)
+                        ptDestination.SetValue(vDestination, 1) ' y (droite-gauche)
 
                         'placement du pdf dans une page du nouveau document
                         myDocument.Pages.item(i + 1).Place(OpenFileDialog1.FileName, ptDestination)
@@ -1197,13 +1196,13 @@ nofilp:
                             'changement de la page à placer
                             myPDFPlacePreferences.PageNumber = nPage
                             'récupération de la partie j,i de page pour placement
-                            Dim row As Integer = (FindW / (k + 1)) * m
-                            Dim collone As Integer = (FindH / (j + 1)) * l
+                            Dim hDestination As Integer = (FindW / (k + 1)) * m
+                            Dim vDestination As Integer = (FindH / (j + 1)) * l
                             ' tableau contenant la valeur du positionnement
                             Dim ptDestination As Array = Array.CreateInstance(GetType(Integer), 2)
                             ' le tableau contient la position haut/bas et droite/gauche
-                            ptDestination.SetValue(row, 0) ' x (haut-bas)
-                            ptDestination.SetValue(collone, 1) ' y (droite-gauche)
+                            ptDestination.SetValue(hDestination, 0) ' x (haut-bas)
+                            ptDestination.SetValue(vDestination, 1) ' y (droite-gauche)
 
                             'placement du pdf dans une page du nouveau document
                             myDocument.Pages.item(i + 1).Place(OpenFileDialog1.FileName, ptDestination)
@@ -1381,13 +1380,13 @@ nofilp:
 
                         If recto = True Then
                             'récupération de la partie j,i de page pour placement
-                            Dim row As Integer = (FindW / (k + 1)) * m
-                            Dim collone As Integer = (FindH / (j + 1)) * l
+                            Dim hDestination As Integer = (FindW / (k + 1)) * m
+                            Dim vDestination As Integer = (FindH / (j + 1)) * l
                             ' tableau contenant la valeur du positionnement
                             Dim ptDestination As Array = Array.CreateInstance(GetType(Integer), 2)
                             ' le tableau contient la position haut/bas et droite/gauche
-                            ptDestination.SetValue(row, 0) ' x (haut-bas)
-                            ptDestination.SetValue(collone, 1) ' y (droite-gauche)
+                            ptDestination.SetValue(hDestination, 0) ' x (haut-bas)
+                            ptDestination.SetValue(vDestination, 1) ' y (droite-gauche)
 
                             If nPage <= pagefin Then 'ne pas dépasser la plage de pages de départ
                                 'placement du pdf dans une page du nouveau document
@@ -1395,16 +1394,16 @@ nofilp:
                             End If
                         Else
                             'récupération de la partie j,i de page pour placement (verso: ordre horizontal inversé)
-                            Dim row As Integer = (FindW / (k + 1)) * (k - m)
+                            Dim hDestination As Integer = (FindW / (k + 1)) * (k - m)
                             ' On a back the column is mirrored (k - m) and the rows are kept, so
                             ' the page printed behind a cell belongs to the same pile. E.g. pages
                             ' 1 to 8, nbex 2 across: the front is 1 | 5 and the back is 6 | 2.
-                            Dim collone As Integer = (FindH / (j + 1)) * l
+                            Dim vDestination As Integer = (FindH / (j + 1)) * l
                             ' tableau contenant la valeur du positionnement
                             Dim ptDestination As Array = Array.CreateInstance(GetType(Integer), 2)
                             ' le tableau contient la position haut/bas et droite/gauche
-                            ptDestination.SetValue(row, 0) ' x (haut-bas)
-                            ptDestination.SetValue(collone, 1) ' y (droite-gauche)
+                            ptDestination.SetValue(hDestination, 0) ' x (haut-bas)
+                            ptDestination.SetValue(vDestination, 1) ' y (droite-gauche)
 
                             If nPage <= pagefin Then 'ne pas dépasser la plage de pages de départ
                                 'placement du pdf dans une page du nouveau document
