@@ -109,11 +109,11 @@ myErrorHandler:
 
         Dim i, j, k, l, m As Integer
 
-        Dim paddingInt As Object = 0 'zéro pages blanches pour ce cas
+        Dim blankPages As Object = 0 'zéro pages blanches pour ce cas
         'lecture des valeurs proposées par l'utilisateur
         pagedebut = Convert.ToInt32(NumericUpDown1.Value) ' conversion décimal->integer
         pagefin = Convert.ToInt32(NumericUpDown2.Value)
-        Dim padding As Object = (pagefin - pagedebut + 1) ' nombre total de pages du nouveau document
+        Dim rangePages As Object = (pagefin - pagedebut + 1) ' nombre total de pages du nouveau document
         nbpage = pagefin - pagedebut + 1 'nombre de pages total
 
         ' Rounds nbpage up to a multiple of nbex. Only exact equality ends the loop, so the
@@ -122,7 +122,7 @@ myErrorHandler:
         ' enabling ensures.
         While (Math.Round(nbpage / nbex) * nbex <> nbpage) ' addition de pages blanches
             nbpage = nbpage + 1
-            paddingInt = paddingInt + 1
+            blankPages = blankPages + 1
         End While
 
         ' E.g. pages 1 to 10 with nbex 4 are padded to 12, which gives 3 InDesign pages.
@@ -314,21 +314,21 @@ myErrorHandler:
 
         Dim i, j, k, l, m As Integer
 
-        Dim paddingInt As Object = 0 'zéro pages blanches pour ce cas
+        Dim blankPages As Object = 0 'zéro pages blanches pour ce cas
         'lecture des valeurs proposées par l'utilisateur
         pagedebut = Convert.ToInt32(NumericUpDown1.Value) ' conversion décimal->integer
         pagefin = Convert.ToInt32(NumericUpDown2.Value)
-        Dim padding As Object = (pagefin - pagedebut + 1) ' nombre total de pages du nouveau document
+        Dim rangePages As Object = (pagefin - pagedebut + 1) ' nombre total de pages du nouveau document
         nbpage = pagefin - pagedebut + 1 'nombre de pages total
 
         While (Math.Round(nbpage / nbex) * nbex <> nbpage) ' addition de pages blanches
             nbpage = nbpage + 1
-            paddingInt = paddingInt + 1
+            blankPages = blankPages + 1
         End While
 
-        ' padding is the unpadded count, so the document has exactly one page per PDF page. E.g.
+        ' rangePages is the unpadded count, so the document has exactly one page per PDF page. E.g.
         ' pages 2 to 4 with nbex 4 give three pages, each holding four copies of one page.
-        Dim pagesProPDF As Integer = padding
+        Dim pagesProPDF As Integer = rangePages
 
 
         'gestion du document InDesign cible
@@ -580,27 +580,27 @@ myErrorHandler:
         ptDestination4b.SetValue(0, 1) ' droite (droite-gauche)
 
 
-        Dim paddingInt As Object = 0 'zéro pages blanches pour ce cas
+        Dim blankPages As Object = 0 'zéro pages blanches pour ce cas
         'lecture des valeurs proposées par l'utilisateur
         pagedebut = Convert.ToInt32(NumericUpDown1.Value) ' conversion décimal->integer
         pagefin = Convert.ToInt32(NumericUpDown2.Value)
-        Dim padding As Object = (pagefin - pagedebut + 1) ' nombre total de pages du nouveau document
+        Dim rangePages As Object = (pagefin - pagedebut + 1) ' nombre total de pages du nouveau document
 
         ' A one-page range cannot make a booklet. The form is reset and no document is created.
-        If padding = 1 Then
+        If rangePages = 1 Then
             majfintache()
             Exit Sub
         End If
 
 
-        nbpage = padding 'nombre de pages total
+        nbpage = rangePages 'nombre de pages total
 
 
         ' The range is padded to a multiple of 4, because one folded sheet carries four pages.
-        ' E.g. 6 pages become 8, with paddingInt = 2.
+        ' E.g. 6 pages become 8, with blankPages = 2.
         While (Math.Round(nbpage / 4) * 4 <> nbpage) ' addition de pages blanches
             nbpage = nbpage + 1
-            paddingInt = paddingInt + 1
+            blankPages = blankPages + 1
         End While
 
         ' 4 pages par InDesign
@@ -662,10 +662,10 @@ myErrorHandler:
                     'récupération de la partie j,i de page pour placement
                     myPDFPlacePreferences.PageNumber = pagedebut - 1 + (pagerestante)
                     ' The padded numbers are the highest ones, and pagerestante visits them first.
-                    ' So the first paddingInt outer slots stay empty, though PageNumber is still
+                    ' So the first blankPages outer slots stay empty, though PageNumber is still
                     ' set. E.g. 6 pages: blank|1, 2|blank, 6|3, 4|5.
-                    If paddingInt <> 0 Then
-                        paddingInt = paddingInt - 1
+                    If blankPages <> 0 Then
+                        blankPages = blankPages - 1
                     Else
                         myDocument.Pages.item(i).Place(OpenFileDialog1.FileName, ptDestination4a)
                     End If
@@ -679,8 +679,8 @@ myErrorHandler:
                 ' Even pages mirror the odd ones, so the back of each sheet pairs with its front.
                 If Math.Round(i / 2) * 2 = i Then
                     myPDFPlacePreferences.PageNumber = pagedebut - 1 + (pagerestante)
-                    If paddingInt <> 0 Then
-                        paddingInt = paddingInt - 1
+                    If blankPages <> 0 Then
+                        blankPages = blankPages - 1
                     Else
                         myDocument.Pages.item(i).Place(OpenFileDialog1.FileName, ptDestination4b)
                     End If
@@ -1052,16 +1052,16 @@ nofilp:
         Dim i, j, k, l, m As Integer
 
 
-        Dim paddingInt As Object = 0 'zéro pages blanches pour ce cas
+        Dim blankPages As Object = 0 'zéro pages blanches pour ce cas
         'lecture des valeurs proposées par l'utilisateur
         pagedebut = Convert.ToInt32(NumericUpDown1.Value) ' conversion décimal->integer
         pagefin = Convert.ToInt32(NumericUpDown2.Value)
-        Dim padding As Object = (pagefin - pagedebut + 1) ' nombre total de pages du nouveau document
+        Dim rangePages As Object = (pagefin - pagedebut + 1) ' nombre total de pages du nouveau document
         nbpage = pagefin - pagedebut + 1 'nombre de pages total
 
         While (Math.Round(nbpage / nbex) * nbex <> nbpage) ' addition de pages blanches
             nbpage = nbpage + 1
-            paddingInt = paddingInt + 1
+            blankPages = blankPages + 1
         End While
 
         Dim pagesProPDF As Integer = nbpage / nbex ' calcul du nombre de page InDesign
@@ -1239,18 +1239,18 @@ nofilp:
         Dim i, j, k, l, m As Integer
 
 
-        Dim paddingInt As Object = 0 'zéro pages blanches pour ce cas
+        Dim blankPages As Object = 0 'zéro pages blanches pour ce cas
         'lecture des valeurs proposées par l'utilisateur
         pagedebut = Convert.ToInt32(NumericUpDown1.Value) ' conversion décimal->integer
         pagefin = Convert.ToInt32(NumericUpDown2.Value)
-        Dim padding As Object = (pagefin - pagedebut + 1) ' nombre total de pages du nouveau document
+        Dim rangePages As Object = (pagefin - pagedebut + 1) ' nombre total de pages du nouveau document
         nbpage = pagefin - pagedebut + 1 'nombre de pages total
 
         ' The range is padded to a multiple of 2 * nbex, so pagesProPDF is even and every front
         ' has a back. E.g. 5 pages with nbex 2 become 8, giving 4 InDesign pages.
         While (Math.Round(nbpage / (2 * nbex)) * (2 * nbex) <> nbpage) ' addition de pages blanches
             nbpage = nbpage + 1
-            paddingInt = paddingInt + 1
+            blankPages = blankPages + 1
         End While
 
         Dim pagesProPDF As Integer = nbpage / nbex ' calcul du nombre de page InDesign
@@ -1456,26 +1456,26 @@ nofilp:
         ptDestination4b.SetValue(0, 1) ' droite (droite-gauche)
 
 
-        Dim paddingInt As Object = 0 'zéro pages blanches pour ce cas
+        Dim blankPages As Object = 0 'zéro pages blanches pour ce cas
         'lecture des valeurs proposées par l'utilisateur
         pagedebut = Convert.ToInt32(NumericUpDown1.Value) ' conversion décimal->integer
         pagefin = Convert.ToInt32(NumericUpDown2.Value)
-        Dim padding As Object = (pagefin - pagedebut + 1) ' nombre total de pages du nouveau document
+        Dim rangePages As Object = (pagefin - pagedebut + 1) ' nombre total de pages du nouveau document
 
         ' A one-page range is reset without creating a document.
-        If padding = 1 Then
+        If rangePages = 1 Then
             majfintache()
             Exit Sub
         End If
 
 
-        nbpage = padding 'nombre de pages total
+        nbpage = rangePages 'nombre de pages total
 
 
         ' The range is padded to a multiple of 4, so the last leaf is complete.
         While (Math.Round(nbpage / 4) * 4 <> nbpage) ' addition de pages blanches
             nbpage = nbpage + 1
-            paddingInt = paddingInt + 1
+            blankPages = blankPages + 1
         End While
 
         ' 4 pages par InDesign
@@ -1533,17 +1533,17 @@ nofilp:
                 If Math.Round(i / 2) * 2 <> i Then
                     'récupération de la partie 4a
                     myPDFPlacePreferences.PageNumber = pagedebut - 1 + (tempor + 3)
-                    ' Relative numbers above padding, the unpadded count, are blanks and the slot
+                    ' Relative numbers above rangePages, the unpadded count, are blanks and the slot
                     ' is left empty. E.g. 6 pages: the third page is blank|5 and the fourth is
                     ' 6|blank.
-                    If (tempor + 3) > padding Then
-                        paddingInt = paddingInt - 1
+                    If (tempor + 3) > rangePages Then
+                        blankPages = blankPages - 1
                     Else
                         myDocument.Pages.item(i).Place(OpenFileDialog1.FileName, ptDestination4a)
                     End If
 
-                    If tempor > padding Then
-                        paddingInt = paddingInt - 1
+                    If tempor > rangePages Then
+                        blankPages = blankPages - 1
                     Else
                         myPDFPlacePreferences.PageNumber = pagedebut - 1 + (tempor)
                         myDocument.Pages.item(i).Place(OpenFileDialog1.FileName, ptDestination4b)
@@ -1553,14 +1553,14 @@ nofilp:
 
                 If Math.Round(i / 2) * 2 = i Then
                     myPDFPlacePreferences.PageNumber = pagedebut - 1 + (tempor - 1)
-                    If (tempor - 1) > padding Then
-                        paddingInt = paddingInt - 1
+                    If (tempor - 1) > rangePages Then
+                        blankPages = blankPages - 1
                     Else
                         myDocument.Pages.item(i).Place(OpenFileDialog1.FileName, ptDestination4a)
                     End If
 
-                    If tempor > padding Then
-                        paddingInt = paddingInt - 1
+                    If tempor > rangePages Then
+                        blankPages = blankPages - 1
                     Else
                         myPDFPlacePreferences.PageNumber = pagedebut - 1 + (tempor)
                         myDocument.Pages.item(i).Place(OpenFileDialog1.FileName, ptDestination4b)
