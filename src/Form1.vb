@@ -126,7 +126,7 @@ myErrorHandler:
         End While
 
         ' E.g. pages 1 to 10 with nbex 4 are padded to 12, which gives 3 InDesign pages.
-        Dim pagesProPDF As Integer = nbpage / nbex ' calcul du nombre de page InDesign
+        Dim inDesignPages As Integer = nbpage / nbex ' calcul du nombre de page InDesign
 
 
         'gestion du document InDesign cible
@@ -168,7 +168,7 @@ myErrorHandler:
         'passage par l'objet preferences du doucument (collections doubles, on note l'utilisation du s dans certains cas...)
         myDocPreferences = myDocument.DocumentPreferences
         myDocPreferences.AllowPageShuffle = True ' nouveau  /**CS2**/ permet à InDesign2 de mettre en pages les pages...
-        myDocPreferences.PagesPerDocument = pagesProPDF ' nombre de pages du nouveau document InDesign
+        myDocPreferences.PagesPerDocument = inDesignPages ' nombre de pages du nouveau document InDesign
         ' Read as mm because of the units set above.
         myDocPreferences.PageHeight = FindH ' hauteur en mm
         myDocPreferences.PageWidth = FindW ' longueur en mm
@@ -253,7 +253,7 @@ myErrorHandler:
         ' are put back.
         Try
             'création des pages du nouveau document
-            For i = 0 To pagesProPDF - 1
+            For i = 0 To inDesignPages - 1
                 ' Cells fill row by row with PDF page pagedebut + m + (k + 1) * l + nbex * i. E.g.
                 ' pages 3 to 12 with nbex 4 (k=1): sheet 1 holds 3,4 / 5,6, sheet 2 holds 7,8 /
                 ' 9,10, and sheet 3 holds 11,12 over an empty row.
@@ -328,7 +328,7 @@ myErrorHandler:
 
         ' rangePages is the unpadded count, so the document has exactly one page per PDF page. E.g.
         ' pages 2 to 4 with nbex 4 give three pages, each holding four copies of one page.
-        Dim pagesProPDF As Integer = rangePages
+        Dim inDesignPages As Integer = rangePages
 
 
         'gestion du document InDesign cible
@@ -364,7 +364,7 @@ myErrorHandler:
         'passage par l'objet preferences du doucument (collections doubles, on note l'utilisation du s dans certains cas...)
         myDocPreferences = myDocument.DocumentPreferences
         myDocPreferences.AllowPageShuffle = True ' nouveau  /**CS2**/ permet à InDesign2 de mettre en pages les pages...
-        myDocPreferences.PagesPerDocument = pagesProPDF ' nombre de pages du nouveau document InDesign
+        myDocPreferences.PagesPerDocument = inDesignPages ' nombre de pages du nouveau document InDesign
         myDocPreferences.PageHeight = FindH ' hauteur en mm
         myDocPreferences.PageWidth = FindW ' longueur en mm
 
@@ -442,7 +442,7 @@ myErrorHandler:
 
         Try
             'création des pages du nouveau document
-            For i = 0 To pagesProPDF - 1
+            For i = 0 To inDesignPages - 1
                 For l = 0 To j ' vertical
                     ' nPage depends only on i, so every cell of the page repeats the same PDF
                     ' page.
@@ -604,13 +604,13 @@ myErrorHandler:
         End While
 
         ' 4 pages par InDesign
-        Dim pagesProPDF As Integer
+        Dim inDesignPages As Integer
         ' Two PDF pages per InDesign page. E.g. 8 padded pages give 4 InDesign pages, that is 2
         ' sheets front and back.
         If (CInt(nbpage / 2) * 2 <> nbpage) Then
-            pagesProPDF = ((nbpage / 2) + 1)
+            inDesignPages = ((nbpage / 2) + 1)
         Else
-            pagesProPDF = (nbpage / 2)
+            inDesignPages = (nbpage / 2)
         End If
 
         'gestion du document InDesign cible
@@ -646,7 +646,7 @@ myErrorHandler:
         'passage par l'objet preferences du doucument (collections doubles, on note l'utilisation du s dans certains cas...)
         myDocPreferences = myDocument.DocumentPreferences
         myDocPreferences.AllowPageShuffle = True ' nouveau  /**CS2**/ permet à InDesign2 de mettre en pages les pages...
-        myDocPreferences.PagesPerDocument = pagesProPDF ' nombre de pages du nouveau document InDesign
+        myDocPreferences.PagesPerDocument = inDesignPages ' nombre de pages du nouveau document InDesign
         myDocPreferences.PageHeight = FindH ' hauteur en mm
         myDocPreferences.PageWidth = FindW ' longueur en mm
 
@@ -655,7 +655,7 @@ myErrorHandler:
             ' each page. The inner slot takes page i counting up.
             Dim pagerestante As Integer = nbpage ' dernière page restant à placer
             'création des pages du nouveau document
-            For i = 1 To pagesProPDF
+            For i = 1 To inDesignPages
                 ' Odd InDesign pages put the high page on the left and page i on the right, and
                 ' even pages the reverse. E.g. 8 pages: 8|1, 2|7, 6|3, 4|5.
                 If Math.Round(i / 2) * 2 <> i Then
@@ -1064,7 +1064,7 @@ nofilp:
             blankPages = blankPages + 1
         End While
 
-        Dim pagesProPDF As Integer = nbpage / nbex ' calcul du nombre de page InDesign
+        Dim inDesignPages As Integer = nbpage / nbex ' calcul du nombre de page InDesign
 
 
         'gestion du document InDesign cible
@@ -1100,7 +1100,7 @@ nofilp:
         'passage par l'objet preferences du doucument (collections doubles, on note l'utilisation du s dans certains cas...)
         myDocPreferences = myDocument.DocumentPreferences
         myDocPreferences.AllowPageShuffle = True ' nouveau  /**CS2**/ permet à InDesign2 de mettre en pages les pages...
-        myDocPreferences.PagesPerDocument = pagesProPDF ' nombre de pages du nouveau document InDesign
+        myDocPreferences.PagesPerDocument = inDesignPages ' nombre de pages du nouveau document InDesign
         myDocPreferences.PageHeight = FindH ' hauteur en mm
         myDocPreferences.PageWidth = FindW ' longueur en mm
 
@@ -1179,15 +1179,15 @@ nofilp:
 
         Try
             'création des pages du nouveau document
-            For i = 0 To pagesProPDF - 1
+            For i = 0 To inDesignPages - 1
                 For l = 0 To j ' vertical
-                    ' Cell c = l * (k + 1) + m takes PDF page pagedebut + i + c * pagesProPDF.
-                    ' E.g. pages 1 to 8 with nbex 4 give pagesProPDF 2. Sheet 1 holds 1,3 / 5,7
+                    ' Cell c = l * (k + 1) + m takes PDF page pagedebut + i + c * inDesignPages.
+                    ' E.g. pages 1 to 8 with nbex 4 give inDesignPages 2. Sheet 1 holds 1,3 / 5,7
                     ' and sheet 2 holds 2,4 / 6,8.
                     For m = 0 To k ' horizontal
 
                         '----- détermination de la page à importer et placer -----
-                        Dim nPage As Integer = ((pagedebut - 1 + (i + 1)) + (l * (pagesProPDF * (k + 1))) + (m * pagesProPDF))
+                        Dim nPage As Integer = ((pagedebut - 1 + (i + 1)) + (l * (inDesignPages * (k + 1))) + (m * inDesignPages))
 
 
                         ' Padded numbers fall on the last sheets of the last cells, not at the end
@@ -1246,14 +1246,14 @@ nofilp:
         Dim rangePages As Object = (pagefin - pagedebut + 1) ' nombre total de pages du nouveau document
         nbpage = pagefin - pagedebut + 1 'nombre de pages total
 
-        ' The range is padded to a multiple of 2 * nbex, so pagesProPDF is even and every front
+        ' The range is padded to a multiple of 2 * nbex, so inDesignPages is even and every front
         ' has a back. E.g. 5 pages with nbex 2 become 8, giving 4 InDesign pages.
         While (Math.Round(nbpage / (2 * nbex)) * (2 * nbex) <> nbpage) ' addition de pages blanches
             nbpage = nbpage + 1
             blankPages = blankPages + 1
         End While
 
-        Dim pagesProPDF As Integer = nbpage / nbex ' calcul du nombre de page InDesign
+        Dim inDesignPages As Integer = nbpage / nbex ' calcul du nombre de page InDesign
 
 
         'gestion du document InDesign cible
@@ -1289,7 +1289,7 @@ nofilp:
         'passage par l'objet preferences du doucument (collections doubles, on note l'utilisation du s dans certains cas...)
         myDocPreferences = myDocument.DocumentPreferences
         myDocPreferences.AllowPageShuffle = True ' nouveau  /**CS2**/ permet à InDesign2 de mettre en pages les pages...
-        myDocPreferences.PagesPerDocument = pagesProPDF ' nombre de pages du nouveau document InDesign
+        myDocPreferences.PagesPerDocument = inDesignPages ' nombre de pages du nouveau document InDesign
         myDocPreferences.PageHeight = FindH ' hauteur en mm
         myDocPreferences.PageWidth = FindW ' longueur en mm
 
@@ -1367,13 +1367,13 @@ nofilp:
 
         Try
             'création des pages du nouveau document
-            For i = 0 To pagesProPDF - 1
+            For i = 0 To inDesignPages - 1
                 For l = 0 To j ' vertical
                     ' Same page order as the piles in Button4_Click: cell c = l * (k + 1) + m
-                    ' takes pages pagedebut + c * pagesProPDF onward.
+                    ' takes pages pagedebut + c * inDesignPages onward.
                     For m = 0 To k ' horizontal
                         '----- détermination de la page à importer et placer -----
-                        Dim nPage As Integer = ((pagedebut - 1 + (i + 1)) + (m * pagesProPDF) + (l * (k + 1) * pagesProPDF))
+                        Dim nPage As Integer = ((pagedebut - 1 + (i + 1)) + (m * inDesignPages) + (l * (k + 1) * inDesignPages))
 
                         'changement de la page à placer
                         myPDFPlacePreferences.PageNumber = nPage
@@ -1479,11 +1479,11 @@ nofilp:
         End While
 
         ' 4 pages par InDesign
-        Dim pagesProPDF As Integer
+        Dim inDesignPages As Integer
         If (CInt(nbpage / 2) * 2 <> nbpage) Then
-            pagesProPDF = ((nbpage / 2) + 1)
+            inDesignPages = ((nbpage / 2) + 1)
         Else
-            pagesProPDF = (nbpage / 2)
+            inDesignPages = (nbpage / 2)
         End If
 
         'gestion du document InDesign cible
@@ -1519,14 +1519,14 @@ nofilp:
         'passage par l'objet preferences du doucument (collections doubles, on note l'utilisation du s dans certains cas...)
         myDocPreferences = myDocument.DocumentPreferences
         myDocPreferences.AllowPageShuffle = True ' nouveau  /**CS2**/ permet à InDesign2 de mettre en pages les pages...
-        myDocPreferences.PagesPerDocument = pagesProPDF ' nombre de pages du nouveau document InDesign
+        myDocPreferences.PagesPerDocument = inDesignPages ' nombre de pages du nouveau document InDesign
         myDocPreferences.PageHeight = FindH ' hauteur en mm
         myDocPreferences.PageWidth = FindW ' longueur en mm
 
         'création des pages du nouveau document
         Dim tempor As Integer = 1
         Try
-            For i = 1 To pagesProPDF 'récupération de la partie 4a,haut
+            For i = 1 To inDesignPages 'récupération de la partie 4a,haut
                 ' Odd pages put tempor + 3 left and tempor right, and even pages put tempor - 1
                 ' left and tempor right. E.g. 8 pages: 4|1, 2|3, 8|5, 6|7, so each leaf folds to
                 ' 1-2-3-4, then 5-6-7-8.
