@@ -1524,49 +1524,49 @@ nofilp:
         myDocPreferences.PageWidth = FindW ' longueur en mm
 
         'création des pages du nouveau document
-        Dim tempor As Integer = 1
+        Dim rightPage As Integer = 1
         Try
             For i = 1 To inDesignPages 'récupération de la partie 4a,haut
-                ' Odd pages put tempor + 3 left and tempor right, and even pages put tempor - 1
-                ' left and tempor right. E.g. 8 pages: 4|1, 2|3, 8|5, 6|7, so each leaf folds to
-                ' 1-2-3-4, then 5-6-7-8.
+                ' Odd pages put rightPage + 3 left and rightPage right, and even pages put
+                ' rightPage - 1 left and rightPage right. E.g. 8 pages: 4|1, 2|3, 8|5, 6|7, so each
+                ' leaf folds to 1-2-3-4, then 5-6-7-8.
                 If Math.Round(i / 2) * 2 <> i Then
                     'récupération de la partie 4a
-                    myPDFPlacePreferences.PageNumber = pagedebut - 1 + (tempor + 3)
+                    myPDFPlacePreferences.PageNumber = pagedebut - 1 + (rightPage + 3)
                     ' Relative numbers above rangePages, the unpadded count, are blanks and the slot
                     ' is left empty. E.g. 6 pages: the third page is blank|5 and the fourth is
                     ' 6|blank.
-                    If (tempor + 3) > rangePages Then
+                    If (rightPage + 3) > rangePages Then
                         blankPages = blankPages - 1
                     Else
                         myDocument.Pages.item(i).Place(OpenFileDialog1.FileName, ptDestination4a)
                     End If
 
-                    If tempor > rangePages Then
+                    If rightPage > rangePages Then
                         blankPages = blankPages - 1
                     Else
-                        myPDFPlacePreferences.PageNumber = pagedebut - 1 + (tempor)
+                        myPDFPlacePreferences.PageNumber = pagedebut - 1 + (rightPage)
                         myDocument.Pages.item(i).Place(OpenFileDialog1.FileName, ptDestination4b)
                     End If
 
                 End If
 
                 If Math.Round(i / 2) * 2 = i Then
-                    myPDFPlacePreferences.PageNumber = pagedebut - 1 + (tempor - 1)
-                    If (tempor - 1) > rangePages Then
+                    myPDFPlacePreferences.PageNumber = pagedebut - 1 + (rightPage - 1)
+                    If (rightPage - 1) > rangePages Then
                         blankPages = blankPages - 1
                     Else
                         myDocument.Pages.item(i).Place(OpenFileDialog1.FileName, ptDestination4a)
                     End If
 
-                    If tempor > rangePages Then
+                    If rightPage > rangePages Then
                         blankPages = blankPages - 1
                     Else
-                        myPDFPlacePreferences.PageNumber = pagedebut - 1 + (tempor)
+                        myPDFPlacePreferences.PageNumber = pagedebut - 1 + (rightPage)
                         myDocument.Pages.item(i).Place(OpenFileDialog1.FileName, ptDestination4b)
                     End If
                 End If
-                tempor = tempor + 2
+                rightPage = rightPage + 2
 
             Next
 
