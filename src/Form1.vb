@@ -162,7 +162,7 @@ myErrorHandler:
         myDocument = myInDesign.Documents.Add()
 
         'le document InDesign actif (dernier ajouté) est ajouté par default dans la variable myDocument...
-        'comme la variable myDocument peut être modifiée par la suite, il est préférable de startifier explicitement le document actif
+        'comme la variable myDocument peut être modifiée par la suite, il est préférable de spécifier explicitement le document actif
         myDocument = myInDesign.ActiveDocument
 
         'passage par l'objet preferences du doucument (collections doubles, on note l'utilisation du s dans certains cas...)
@@ -358,7 +358,7 @@ myErrorHandler:
         myDocument = myInDesign.Documents.Add()
 
         'le document InDesign actif (dernier ajouté) est ajouté par default dans la variable myDocument...
-        'comme la variable myDocument peut être modifiée par la suite, il est préférable de startifier explicitement le document actif
+        'comme la variable myDocument peut être modifiée par la suite, il est préférable de spécifier explicitement le document actif
         myDocument = myInDesign.ActiveDocument
 
         'passage par l'objet preferences du doucument (collections doubles, on note l'utilisation du s dans certains cas...)
@@ -640,7 +640,7 @@ myErrorHandler:
         myDocument = myInDesign.Documents.Add()
 
         'le document InDesign actif (dernier ajouté) est ajouté par default dans la variable myDocument...
-        'comme la variable myDocument peut être modifiée par la suite, il est préférable de startifier explicitement le document actif
+        'comme la variable myDocument peut être modifiée par la suite, il est préférable de spécifier explicitement le document actif
         myDocument = myInDesign.ActiveDocument
 
         'passage par l'objet preferences du doucument (collections doubles, on note l'utilisation du s dans certains cas...)
@@ -1094,7 +1094,7 @@ nofilp:
         myDocument = myInDesign.Documents.Add()
 
         'le document InDesign actif (dernier ajouté) est ajouté par default dans la variable myDocument...
-        'comme la variable myDocument peut être modifiée par la suite, il est préférable de startifier explicitement le document actif
+        'comme la variable myDocument peut être modifiée par la suite, il est préférable de spécifier explicitement le document actif
         myDocument = myInDesign.ActiveDocument
 
         'passage par l'objet preferences du doucument (collections doubles, on note l'utilisation du s dans certains cas...)
@@ -1283,7 +1283,7 @@ nofilp:
         myDocument = myInDesign.Documents.Add()
 
         'le document InDesign actif (dernier ajouté) est ajouté par default dans la variable myDocument...
-        'comme la variable myDocument peut être modifiée par la suite, il est préférable de startifier explicitement le document actif
+        'comme la variable myDocument peut être modifiée par la suite, il est préférable de spécifier explicitement le document actif
         myDocument = myInDesign.ActiveDocument
 
         'passage par l'objet preferences du doucument (collections doubles, on note l'utilisation du s dans certains cas...)
@@ -1513,7 +1513,7 @@ nofilp:
         myDocument = myInDesign.Documents.Add()
 
         'le document InDesign actif (dernier ajouté) est ajouté par default dans la variable myDocument...
-        'comme la variable myDocument peut être modifiée par la suite, il est préférable de startifier explicitement le document actif
+        'comme la variable myDocument peut être modifiée par la suite, il est préférable de spécifier explicitement le document actif
         myDocument = myInDesign.ActiveDocument
 
         'passage par l'objet preferences du doucument (collections doubles, on note l'utilisation du s dans certains cas...)
